@@ -4,7 +4,7 @@ Imports System.Text
 Public Class FormMain
     Dim rootpath As String = System.Windows.Forms.Application.StartupPath
     Dim mCount As Integer = 0
-    Dim picpath As String = rootpath & "\PIC\"
+    Dim picpath As String = Path.Combine(rootpath, "PIC") & Path.DirectorySeparatorChar
     Public MyPictureBoxes(,) As PictureBox
     ''' <summary>
     ''' Tag of the selected cell as "row,col"; starts at the top-left cell.
@@ -176,7 +176,7 @@ Public Class FormMain
         For Count1 As Integer = 0 To 98
             Dim cmbd As ClsComb
             Nnum = String.Format("{0:d3}", Count1 + 1)
-            cmbd = New ClsComb(Nnum, CStr(Count1 + 1))
+            cmbd = New ClsComb(CStr(Count1 + 1), Nnum)
             cmbNWCode.Items.Add(cmbd)
         Next
         cmbNWCode.DisplayMember = "NAME"
@@ -210,7 +210,6 @@ Public Class FormMain
             ListView1.Items(i).Text = ""
             ListView1.Items(i).Tag = exts(exts.Length - count)
             img.Dispose()
-            img2.Dispose()
             count = count + 1
 
         Next
