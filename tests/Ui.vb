@@ -11,9 +11,9 @@ Friend Class Ui
 
     Public Shared ReadOnly Folder As String = Path.GetDirectoryName(GetType(NetWorkKANRI.FormMain).Assembly.Location)
     Public ReadOnly Messages As New List(Of String)
-    Public ReadOnly Main As NetWorkKANRI.FormMain
+    Public Main As NetWorkKANRI.FormMain
     Public ReadOnly DbPath As String = Path.Combine(Path.GetTempPath(), "nwk-" & Guid.NewGuid().ToString("N") & ".accdb")
-    ''' <summary>A DialogResult answers the next message box; an Action(Of Form) handles the next other dialog.</summary>
+    ''' <summary>A DialogResult answers the next message box; a Sub(form) handles the next other dialog.</summary>
     Private ReadOnly answers As New Queue(Of Object)
     Private ReadOnly handled As New HashSet(Of Form)
     Private WithEvents ticker As New Timer With {.Interval = 20}
@@ -27,6 +27,17 @@ Friend Class Ui
         End If
         File.WriteAllText(Path.Combine(Folder, "config.ini"), "[DB_INFO]" & vbCrLf & "DBPATH=" & If(withDatabase, DbPath, "") & vbCrLf & "USERID=" & vbCrLf & "PASS=" & vbCrLf)
         ticker.Start()
+        Open()
+    End Sub
+
+    ''' <summary>Closes the main window and opens it anew, as a restart of the program does.</summary>
+    Public Sub Restart()
+        Main.Close()
+        Main.Dispose()
+        Open()
+    End Sub
+
+    Private Sub Open()
         Main = NetWorkKANRI.My.MyProject.Forms.FormMain
         ' The program looks for config.ini, PIC and DOC beside itself; inside the test host that is
         ' the folder of NetWorkKANRI.exe.
@@ -42,6 +53,18 @@ Friend Class Ui
 
     Public Shared Function Invoke(ByVal target As Object, ByVal name As String, ParamArray args() As Object) As Object
         Return target.GetType().GetMethod(name, BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(target, args)
+    End Function
+
+    Public Shared Function GetField(ByVal target As Object, ByVal name As String) As Object
+        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(target)
+    End Function
+
+    ''' <summary>Answers a file dialog with a path, as typing it and pressing its button does.</summary>
+    Public Shared Function ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String) As Action(Of Form)
+        Return Sub(f)
+                   CType(GetField(dialog, "fileNameComboBox"), ComboBox).Text = fileName
+                   CType(GetField(dialog, "openSaveButton"), Button).PerformClick()
+               End Sub
     End Function
 
     Public Sub Answer(ParamArray items() As Object)
@@ -83,9 +106,10 @@ Friend Class Ui
                 handled.Add(f)
                 Messages.Add(CStr(text.GetValue(f)))
                 f.DialogResult = If(answers.Count > 0 AndAlso TypeOf answers.Peek() Is DialogResult, CType(answers.Dequeue(), DialogResult), DialogResult.OK)
-            ElseIf answers.Count > 0 AndAlso TypeOf answers.Peek() Is Action(Of Form) Then
+            ElseIf answers.Count > 0 AndAlso TypeOf answers.Peek() Is [Delegate] Then
                 handled.Add(f)
-                CType(answers.Dequeue(), Action(Of Form))(f)
+                ' Run from the dialog's own message loop, so that the dialog may show message boxes.
+                f.BeginInvoke(answers.Dequeue(), f)
             End If
         Next
     End Sub
