@@ -62,8 +62,8 @@ Friend Class Ui
     ''' <summary>Answers a file dialog with a path, as typing it and pressing its button does.</summary>
     Public Shared Function ChooseFile(ByVal dialog As FileDialog, ByVal fileName As String) As Action(Of Form)
         Return Sub(f)
-                   CType(GetField(dialog, "fileNameComboBox"), ComboBox).Text = fileName
-                   CType(GetField(dialog, "openSaveButton"), Button).PerformClick()
+                   CType(GetType(FileDialog).GetField("fileNameComboBox", BindingFlags.NonPublic Or BindingFlags.Instance).GetValue(dialog), ComboBox).Text = fileName
+                   GetType(FileDialog).GetMethod("OnClickOpenSaveButton", BindingFlags.NonPublic Or BindingFlags.Instance).Invoke(dialog, {dialog, EventArgs.Empty})
                End Sub
     End Function
 
@@ -86,6 +86,14 @@ Friend Class Ui
     ''' <summary>Releases a mouse button on a cell; a left click twice within the timer makes a double-click.</summary>
     Public Sub Click(ByVal row As Integer, ByVal col As Integer, Optional ByVal button As MouseButtons = MouseButtons.Left)
         Invoke(Cell(row, col), "OnMouseUp", New MouseEventArgs(button, 1, 5, 5, 0))
+    End Sub
+
+    ''' <summary>Waits until the double-click timer has run out, so that the next click is a single one.</summary>
+    Public Sub Settle()
+        Do While Main.Timer1.Enabled
+            Application.DoEvents()
+            Threading.Thread.Sleep(10)
+        Loop
     End Sub
 
     Public Function Rows(ByVal sql As String) As DataTable
