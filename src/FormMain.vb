@@ -371,7 +371,7 @@ Public Class FormMain
                 mCount = mCount + 1
             Else
                 If mCount = 0 Then
-                    If div(strs(0), strs(1)) > 0 Then
+                    If div(sender.tag.Split(",")(0), sender.tag.Split(",")(1)) > 0 Then
                         mCount = mCount + 1
                     End If
                 End If
