@@ -3,8 +3,7 @@ Imports Mono.Data.Sqlite
 Public Class DatabaseTests
     ''' <summary>Opens 編集→プロパティ on a cell and fills the dialog as a user does, then presses OK.</summary>
     Private Shared Sub SetProperties(ByVal ui As Ui, ByVal row As Integer, ByVal col As Integer, ByVal code As String, Optional ByVal ip As String = "", Optional ByVal layer As Integer = 0, Optional ByVal parent As String = Nothing, Optional ByVal inUse As Integer = 1, Optional ByVal present As Integer = 1, Optional ByVal listed As List(Of String) = Nothing)
-        ui.Settle()
-        ui.Click(row, col)
+        ui.SelectCell(row, col)
         ui.Answer(Sub(f)
                       Dim prop = CType(f, NetWorkKANRI.FormProp)
                       listed?.AddRange(prop.cmbNODE_CD.Items.Cast(Of Object).Select(Function(i) i.ToString()))

@@ -89,11 +89,17 @@ Friend Class Ui
     End Sub
 
     ''' <summary>Waits until the double-click timer has run out, so that the next click is a single one.</summary>
-    Public Sub Settle()
+    Private Sub Settle()
         Do While Main.Timer1.Enabled
             Application.DoEvents()
             Threading.Thread.Sleep(10)
         Loop
+    End Sub
+
+    ''' <summary>A single click on a cell, after any earlier click has stopped counting toward a double-click.</summary>
+    Public Sub SelectCell(ByVal row As Integer, ByVal col As Integer)
+        Settle()
+        Click(row, col)
     End Sub
 
     Public Function Rows(ByVal sql As String) As DataTable
