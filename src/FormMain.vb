@@ -1399,15 +1399,13 @@ Public Class FormMain
     Private Function OutputCSV(ByVal OutDS As DataTable) As Boolean
         Dim er As Encoding = Encoding.GetEncoding("UTF-8")
         Dim strs As String
-        Dim cmbd As ClsComb
         Dim cmbdd As ClsComb
         Dim sb As New System.Text.StringBuilder
 
-        cmbd = cmbJIGYOSHO.Items(cmbJIGYOSHO.SelectedIndex)
         cmbdd = cmbNWCode.Items(cmbNWCode.SelectedIndex)
         ' The network part goes through CInt, so network 7 of place "A01" suggests
         ' "A01(7)機器リスト.csv".
-        SaveFileDialog1.FileName = cmbd.name & "(" & CInt(cmbdd.Id) & ")機器リスト.csv"
+        SaveFileDialog1.FileName = cmbJIGYOSHO.Text & "(" & CInt(cmbdd.Id) & ")機器リスト.csv"
         SaveFileDialog1.Filter = "CSVファイル(*.csv) |*.csv"
         SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
 

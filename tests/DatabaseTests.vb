@@ -66,7 +66,9 @@ Public Class DatabaseTests
             Dim m = ui.Main
             Assert.Equal({"-", "本社"}, m.cmbJIGYOSHO.Items.Cast(Of Object).Select(Function(i) i.ToString()))
             Assert.Equal({"001", "099"}, {m.cmbNWCode.Items(0).ToString(), m.cmbNWCode.Items(98).ToString()})
-            Commit(m.cmbJIGYOSHO, 1)
+            ' The place is typed into the box's text field and Enter pressed, as a user does: the list's selection does not follow the text.
+            CType(Ui.GetField(m.cmbJIGYOSHO, "textbox_ctrl"), TextBox).Text = "本社"
+            Ui.Invoke(m.cmbJIGYOSHO, "OnKeyUp", New KeyEventArgs(Keys.Enter))
             Commit(m.cmbNWCode, 2)
             Assert.Empty(ui.Messages)
             Assert.Equal("本社LAN", m.tbNW_NAME.Text)
