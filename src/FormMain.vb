@@ -573,8 +573,7 @@ Public Class FormMain
     End Function
 
     ''' <summary>
-    ''' A failed query also returns 0, so a save then continues as a new network without the
-    ''' overwrite prompt.
+    ''' A failed query returns -1, so a save still asks before overwriting and a delete still tries.
     ''' </summary>
     Private Function NODE_VIEW_ExistsCheck() As Integer
         Dim SQL As StringBuilder = New StringBuilder
@@ -594,7 +593,7 @@ Public Class FormMain
                 AC_cmd.Parameters.AddWithValue("@NW_CODE", cmbd.Id)
                 AC_ret = AC_cmd.ExecuteScalar
             Catch ex As Exception
-                Return 0
+                Return -1
             End Try
         End Using
         Return AC_ret
@@ -653,6 +652,7 @@ Public Class FormMain
         Try
             For Count1 As Integer = 0 To 19
                 For Count2 As Integer = 0 To 19
+                    If MyPictureBoxes(Count1, Count2).Image IsNot Nothing Then MyPictureBoxes(Count1, Count2).Image.Dispose()
                     MyPictureBoxes(Count1, Count2).Image = Nothing
                     MyPictureBoxes(Count1, Count2).BackColor = Color.White
                     nodeNO(Count1, Count2) = 0
@@ -870,17 +870,17 @@ Public Class FormMain
         Dim cmbd As ClsComb
         Dim NNAME As String = tbNW_NAME.Text
         Dim AC_Con As New OleDbConnection
-        Dim AC_tran As OleDbTransaction
+        Dim AC_tran As OleDbTransaction = Nothing
 
         cmbd = cmbNWCode.Items(cmbNWCode.SelectedIndex)
         AC_Con.ConnectionString = ACconn
-        AC_Con.Open()
         AC_cmd = New OleDbCommand
-        AC_cmd.Connection = AC_Con
-        AC_tran = AC_Con.BeginTransaction
-        AC_cmd.Transaction = AC_tran
 
         Try
+            AC_Con.Open()
+            AC_cmd.Connection = AC_Con
+            AC_tran = AC_Con.BeginTransaction
+            AC_cmd.Transaction = AC_tran
             ' All deletes and inserts share one transaction, so a failure at any step rolls back
             ' the whole save; NODE_VIEW rows for all 400 cells are written, empty ones included,
             ' with LAYER_NO taken from imgID.
@@ -926,7 +926,7 @@ Public Class FormMain
             AC_tran.Commit()
         Catch ex As Exception
             MessageBox.Show("保存処理中に異常終了しました。:" & ControlChars.CrLf & ex.Message, "ネットワーク情報保存", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            AC_tran.Rollback()
+            If AC_tran IsNot Nothing Then AC_tran.Rollback()
             Return False
         Finally
             AC_Con.Close()
@@ -1514,9 +1514,9 @@ Public Class FormMain
         If MessageBox.Show("選択中のネットワークを削除しますか?", "ネットワーク削除", MessageBoxButtons.YesNo, MessageBoxIcon.Information) = DialogResult.No Then
             Exit Sub
         Else
-            ' Rows are deleted only when the network exists in NODE_VIEW; the grid, place list and
-            ' message are reset either way.
-            If NODE_VIEW_ExistsCheck() > 0 Then
+            ' Rows are deleted unless the network is known to be missing from NODE_VIEW; the grid,
+            ' place list and message are reset either way.
+            If NODE_VIEW_ExistsCheck() <> 0 Then
                 If AC_DELETE() = False Then
                     MessageBox.Show("ネットワークの削除に失敗しました。", "ネットワーク削除", MessageBoxButtons.OK, MessageBoxIcon.Information)
                     Exit Sub
@@ -1537,17 +1537,17 @@ Public Class FormMain
         Dim cmbd As ClsComb
         Dim NNAME As String = tbNW_NAME.Text
         Dim AC_Con As New OleDbConnection
-        Dim AC_tran As OleDbTransaction
+        Dim AC_tran As OleDbTransaction = Nothing
 
         cmbd = cmbNWCode.Items(cmbNWCode.SelectedIndex)
         AC_Con.ConnectionString = ACconn
-        AC_Con.Open()
         AC_cmd = New OleDbCommand
-        AC_cmd.Connection = AC_Con
-        AC_tran = AC_Con.BeginTransaction
-        AC_cmd.Transaction = AC_tran
 
         Try
+            AC_Con.Open()
+            AC_cmd.Connection = AC_Con
+            AC_tran = AC_Con.BeginTransaction
+            AC_cmd.Transaction = AC_tran
             ' Same three deletes as a save, in one transaction; NODE_PROP is matched by the node
             ' codes still in the arrays, which is why ReSetProp runs only after this returns.
             Call AC_DEL_NV_NL(AC_cmd, "NODE_VIEW", cmbJIGYOSHO.Text, cmbd.Id)
@@ -1562,7 +1562,7 @@ Public Class FormMain
             AC_tran.Commit()
         Catch ex As Exception
             MessageBox.Show("保存処理中に異常終了しました。:" & ControlChars.CrLf & ex.Message, "ネットワーク情報保存", MessageBoxButtons.OK, MessageBoxIcon.Information)
-            AC_tran.Rollback()
+            If AC_tran IsNot Nothing Then AC_tran.Rollback()
             Return False
         Finally
             AC_Con.Close()

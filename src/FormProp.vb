@@ -348,9 +348,11 @@ Public Class FormProp
                     'pass
 
                 Case 2
-                    ' INSERT_NODE_MST shows its own error and returns normally, so the values
-                    ' below are still written when the insert fails.
-                    INSERT_NODE_MST()
+                    ' INSERT_NODE_MST shows its own error and returns False, and then the values
+                    ' below are not written.
+                    If INSERT_NODE_MST() = False Then
+                        Exit Sub
+                    End If
 
             End Select
         End If
@@ -407,7 +409,7 @@ Public Class FormProp
 #Region "キャンセルボタンクリック時"
     Private Sub btnClose_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btnClose.Click
 
-        Me.DialogResult = Windows.Forms.DialogResult.OK
+        Me.DialogResult = Windows.Forms.DialogResult.Cancel
 
     End Sub
 #End Region
@@ -553,7 +555,8 @@ Public Class FormProp
                 OleDbAdpt.Fill(ds, "_NODE_MST")
 
             Catch ex As Exception
-                ' A read error returns 0 without any message, so the OK click then simply stops.
+                ' A read error shows a message and returns 0, so the OK click then stops.
+                MessageBox.Show("読み込みエラー: " & vbCrLf & ex.Message, Me.Text & "機器存在チェック", MessageBoxButtons.OK, MessageBoxIcon.Information)
                 Return 0
             End Try
         End Using
@@ -591,7 +594,7 @@ Public Class FormProp
     End Function
 #End Region
 
-    Private Sub INSERT_NODE_MST()
+    Private Function INSERT_NODE_MST() As Boolean
         'SQL文生成
         Dim sql As New StringBuilder
         sql.Append("INSERT   INTO   NODE_MST   ")
@@ -623,10 +626,11 @@ Public Class FormProp
 
             Catch ex As Exception
                 MessageBox.Show(ex.Message, "マスタ保存エラー")
-                Exit Sub
+                Return False
             End Try
         End Using
-    End Sub
+        Return True
+    End Function
 
 #Region "自動取得チェック変更時イベント"
     Private Sub chkAUTOIP_CheckedChanged(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles chkAUTOIP.CheckedChanged

@@ -132,7 +132,7 @@ Public Class FormSVDBPath
     ''' <param name="e"></param>
     ''' <remarks></remarks>
     Private Sub btnClose_Click(sender As System.Object, e As System.EventArgs) Handles btnClose.Click
-        DialogResult = DialogResult.OK
+        DialogResult = DialogResult.Cancel
     End Sub
 
     Private Sub btnChoose_Click(sender As System.Object, e As System.EventArgs) Handles btnChoose.Click
@@ -145,7 +145,7 @@ Public Class FormSVDBPath
 
         '保存先既定ディレクトリ指定
         If DB_ACCESS_INFO.DBPATH <> "" Then
-            diaOFD.InitialDirectory = DB_ACCESS_INFO.DBPATH
+            diaOFD.InitialDirectory = System.IO.Path.GetDirectoryName(DB_ACCESS_INFO.DBPATH)
         Else
             ' Used when no path has been stored yet.
             diaOFD.InitialDirectory = rootpath
@@ -160,14 +160,16 @@ Public Class FormSVDBPath
         If diaOFD.ShowDialog() = Windows.Forms.DialogResult.OK Then 'ダイアログを表示
             selectfilename = System.IO.Path.GetFileName(diaOFD.FileName)
             ' Any other extension shows an error and keeps the old path.
-            If System.IO.Path.GetExtension(selectfilename) = ".mdb" OrElse _
-               System.IO.Path.GetExtension(selectfilename) = ".accdb" Then
+            If System.IO.Path.GetExtension(selectfilename).ToLower() = ".mdb" OrElse _
+               System.IO.Path.GetExtension(selectfilename).ToLower() = ".accdb" Then
                 txbDBPATH.Text = System.IO.Path.GetFullPath(diaOFD.FileName)
             Else
                 MessageBox.Show("Accessファイルを選択してください。", "ファイル選択エラー", MessageBoxButtons.OK, MessageBoxIcon.Error)
+                diaOFD.Dispose()
                 Exit Sub
             End If
         End If
+        diaOFD.Dispose()
     End Sub
 
 End Class

@@ -298,11 +298,13 @@ Public Class FormStatus
     '-------------------------------------------------------
 #Region "dgvDoubleClick"
     Private Sub dgvPINGSTATUS_CellDoubleClick(sender As Object, e As DataGridViewCellEventArgs) Handles dgvPINGSTATUS.CellDoubleClick
-        ' RowIndex is -1 for the header. MouseDoubleClick acts on the row stored here.
+        ' RowIndex is -1 for the header. MouseDoubleClick stores the row under the pointer again.
         selectedRow = e.RowIndex
     End Sub
 
     Private Sub dgvPINGSTATUS_MouseDoubleClick(sender As Object, e As MouseEventArgs) Handles dgvPINGSTATUS.MouseDoubleClick
+        ' The row under the pointer: -1 for the header and for the blank area below the rows.
+        selectedRow = dgvPINGSTATUS.HitTest(e.X, e.Y).RowIndex
         If selectedRow = -1 Then
             Exit Sub
         End If

@@ -12,10 +12,9 @@ Public Class INI
                                                    ByVal lpFileName As String) As Integer
     End Function
     ''' <summary>
-    ''' With no CharSet this binds the ANSI entry point, so written text passes through the system
-    ''' code page, while the reads use CharSet.Auto.
+    ''' CharSet.Auto, as for the reads, so written text does not pass through the system code page.
     ''' </summary>
-    <DllImport("KERNEL32.DLL")> _
+    <DllImport("KERNEL32.DLL", CharSet:=CharSet.Auto)> _
     Public Shared Function WritePrivateProfileString(ByVal lpAppName As String, _
                                                      ByVal lpKeyName As String, _
                                                      ByVal lpString As String, _

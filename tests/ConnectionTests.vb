@@ -65,10 +65,11 @@ Public Class ConnectionTests
                           status.btnGETPING.PerformClick()
                           statuses = Cells(grid, "STATUS")
                           grid.Rows(0).Cells("STATUS").Value = ""
-                          Ui.Invoke(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 0))
-                          Ui.Invoke(grid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
-                          Ui.Invoke(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, 3))
-                          Ui.Invoke(grid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, 5, 5, 0))
+                          For Each row As Integer In {0, 3}
+                              Dim cell As Rectangle = grid.GetCellDisplayRectangle(0, row, False)
+                              Ui.Invoke(grid, "OnCellDoubleClick", New DataGridViewCellEventArgs(0, row))
+                              Ui.Invoke(grid, "OnMouseDoubleClick", New MouseEventArgs(MouseButtons.Left, 2, cell.X + 5, cell.Y + 5, 0))
+                          Next
                           afterRow = Cells(grid, "STATUS")
                           status.btnClose.PerformClick()
                       End Sub)

@@ -143,7 +143,7 @@ Public Class DatabaseTests
     End Sub
 
     <Fact>
-    Public Sub FailedSaveIsRolledBack()
+    Public Sub FailedSaveIsRolledBackAndAMissingDatabaseFailsSaveAndDelete()
         Using ui As New Ui()
             LayOut(ui)
             ui.Main.NW_SAVE.PerformClick()
@@ -154,6 +154,18 @@ Public Class DatabaseTests
             Assert.StartsWith("保存処理中に異常終了しました。", ui.Messages(2))
             Assert.Equal("ネットワークの保存が失敗しました。", ui.Messages(3))
             Assert.Equal({"本社LAN"}, ui.Rows("SELECT DISTINCT NW_NAME FROM NODE_VIEW").Rows.Cast(Of DataRow).Select(Function(r) r(0).ToString()))
+
+            ' With the database gone, the existence check cannot tell, so the save asks before
+            ' overwriting and the delete tries; both then report their failure.
+            File.Delete(ui.DbPath)
+            ui.Messages.Clear()
+            ui.Answer(DialogResult.Yes)
+            ui.Main.NW_SAVE.PerformClick()
+            ui.Answer(DialogResult.Yes)
+            ui.Main.NW_DEL.PerformClick()
+            Assert.Equal({"ネットワークを上書き保存しますか？", "保存処理中に異常終了しました。:", "ネットワークの保存が失敗しました。",
+                          "選択中のネットワークを削除しますか?", "保存処理中に異常終了しました。:", "ネットワークの削除に失敗しました。"}, ui.Messages.Select(Function(m) m.Split(ControlChars.Cr)(0)))
+            Assert.Equal("RT01", ui.Main.nodeCD(0, 0))
         End Using
     End Sub
 
