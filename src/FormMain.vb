@@ -83,7 +83,7 @@ Public Class FormMain
         If GetDBInfo() = False Then
             Exit Sub
         End If
-        Call cmbSet_cmbJIGYOUSHO()
+        Call cmbSet_cmbJIGYOSHO()
         Call cmbSet_cmbNWCode()
         Call ReSetProp()
     End Sub
@@ -137,7 +137,7 @@ Public Class FormMain
         Return True
     End Function
 
-    Private Sub cmbSet_cmbJIGYOUSHO()
+    Private Sub cmbSet_cmbJIGYOSHO()
         Dim AC_SQL As StringBuilder = New StringBuilder
         Dim cmbd As ClsComb
 
@@ -406,7 +406,7 @@ Public Class FormMain
         End If
     End Sub
 
-    Private Sub DELETEoolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DELETEToolStripMenuItem.Click
+    Private Sub DELETEToolStripMenuItem_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles DELETEToolStripMenuItem.Click
         selectCellDelete()
     End Sub
 
@@ -859,7 +859,7 @@ Public Class FormMain
             ' The place list is rebuilt so a newly saved place code appears; the typed text is
             ' restored afterwards because rebuilding selects index 0.
             Dim cmbJigyo As String = cmbJIGYOSHO.Text
-            cmbSet_cmbJIGYOUSHO()
+            cmbSet_cmbJIGYOSHO()
             cmbJIGYOSHO.Text = cmbJigyo
         End If
         MessageBox.Show(msg, "ネットワーク保存", MessageBoxButtons.OK, MessageBoxIcon.Information)
@@ -1399,13 +1399,13 @@ Public Class FormMain
     Private Function OutputCSV(ByVal OutDS As DataTable) As Boolean
         Dim er As Encoding = Encoding.GetEncoding("UTF-8")
         Dim strs As String
-        Dim cmbdd As ClsComb
+        Dim cmbd As ClsComb
         Dim sb As New System.Text.StringBuilder
 
-        cmbdd = cmbNWCode.Items(cmbNWCode.SelectedIndex)
+        cmbd = cmbNWCode.Items(cmbNWCode.SelectedIndex)
         ' The network part goes through CInt, so network 7 of place "A01" suggests
         ' "A01(7)機器リスト.csv".
-        SaveFileDialog1.FileName = cmbJIGYOSHO.Text & "(" & CInt(cmbdd.Id) & ")機器リスト.csv"
+        SaveFileDialog1.FileName = cmbJIGYOSHO.Text & "(" & CInt(cmbd.Id) & ")機器リスト.csv"
         SaveFileDialog1.Filter = "CSVファイル(*.csv) |*.csv"
         SaveFileDialog1.InitialDirectory = Environment.GetFolderPath(Environment.SpecialFolder.DesktopDirectory)
 
@@ -1526,7 +1526,7 @@ Public Class FormMain
                 End If
             End If
             Call ReSetProp()
-            Call cmbSet_cmbJIGYOUSHO()
+            Call cmbSet_cmbJIGYOSHO()
             cmbJIGYOSHO.Text = "-"
             MessageBox.Show("ネットワークを削除しました。", "ネットワーク削除", MessageBoxButtons.OK, MessageBoxIcon.Information)
         End If

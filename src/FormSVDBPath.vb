@@ -29,7 +29,7 @@ Public Class FormSVDBPath
         Dim insertflg As Boolean = False
         Dim inputcheck As Boolean = False
 
-        Dim iniFileName As String = "DB_INFO"
+        Dim iniSection As String = "DB_INFO"
 
         '入力値チェック
         inputcheck = INPUT_CHECK()
@@ -54,7 +54,7 @@ Public Class FormSVDBPath
         If System.IO.File.Exists(rootpath & "\config.ini") Then
             Try
                 'INIファイルに書き込み
-                WriteINI(rootpath, iniFileName, txbDBPATH.Text, txbUSERID.Text, txbPASS.Text)
+                WriteINI(rootpath, iniSection, txbDBPATH.Text, txbUSERID.Text, txbPASS.Text)
                 ' Reached only when WriteINI returned without throwing.
                 insertflg = True
             Catch ex As Exception
