@@ -246,7 +246,6 @@ Public Class FormMain
 
     Private Sub ListView1_ItemDrag(ByVal sender As Object, ByVal e As System.Windows.Forms.ItemDragEventArgs) Handles ListView1.ItemDrag
         If e.Button = Windows.Forms.MouseButtons.Left Then
-            Dim lv As ListView = CType(sender, ListView)
             DoDragDrop(e.Item, DragDropEffects.Copy)
         End If
     End Sub
@@ -330,8 +329,6 @@ Public Class FormMain
     ''' empty grid gives 1, and gaps left by deletions are not reused.
     ''' </summary>
     Private Function Set_NodeNo() As Integer
-        Dim Ret As Integer
-        Dim maxnum As Integer = 1
         Dim nodeMax As Integer = 0
         For count1 As Integer = 0 To 19
             For count2 As Integer = 0 To 19
@@ -342,9 +339,7 @@ Public Class FormMain
                 End If
             Next
         Next
-        maxnum = nodeMax + 1
-        Ret = maxnum
-        Return Ret
+        Return nodeMax + 1
     End Function
 
     ''' <summary>
@@ -625,8 +620,6 @@ Public Class FormMain
     End Sub
 
     Private Sub NW_OPEN(ByRef ret As Integer)
-        Dim i As Integer = 0
-        Dim msg As String = ""
         If cmbJIGYOSHO.Text = "-" OrElse String.IsNullOrWhiteSpace(cmbJIGYOSHO.Text) Then
             Call ReSetProp()
         Else
@@ -640,7 +633,6 @@ Public Class FormMain
                 ret = 1
             End If
         End If
-        Exit Sub
     End Sub
 
     ''' <summary>
@@ -1535,7 +1527,6 @@ Public Class FormMain
     Private Function AC_DELETE()
         Dim AC_cmd As OleDbCommand
         Dim cmbd As ClsComb
-        Dim NNAME As String = tbNW_NAME.Text
         Dim AC_Con As New OleDbConnection
         Dim AC_tran As OleDbTransaction = Nothing
 

@@ -48,7 +48,6 @@ Public Class FormProp
     ''' </summary>
     Private Sub FormProp_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
 
-        Dim ipad As New System.Net.IPAddress(0)
         'コンボボックス設定
         cmbSet_cmbUSEFLG()
         cmbSet_cmbEXISTS()
@@ -419,12 +418,8 @@ Public Class FormProp
 
         Dim errMSG As String = ""
 
-        'リターン用
-        Dim bl As Boolean = False
-
         'GMSTチェック
         Dim GMST_EXISTS As Integer
-        Dim dt As DataTable = ds.Tables("_NODE_CD")
         GMST_EXISTS = 0
         Dim ipad As String = txbIPadr1.Text & "." & txbIPadr2.Text & "." & txbIPadr3.Text & "." & txbIPadr4.Text
 
@@ -471,9 +466,7 @@ Public Class FormProp
             Exit Function
         End If
 
-        bl = True
-
-        Return bl
+        Return True
 
     End Function
 #End Region

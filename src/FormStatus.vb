@@ -27,7 +27,6 @@ Public Class FormStatus
 
 
     'Nbtstat -aコマンドのレスポンス格納用リスト格納用
-    Dim iplist() As String
     Dim nbret As New ArrayList
     Dim nodelist As New ArrayList
 
@@ -36,7 +35,7 @@ Public Class FormStatus
     Dim adrList As IPAddress() = Dns.GetHostAddresses(hostname)
     Dim ipcv As String()
     Dim segment As String
-    Dim target As String = CStr(1)
+    Dim target As String = "1"
 
 
     Dim selectedRow As Integer
@@ -68,7 +67,6 @@ Public Class FormStatus
 #Region "OnLoad"
     Private Sub FormStatus_Load(sender As Object, e As EventArgs) Handles Me.Load
         Dim ipadd As System.Net.IPAddress = Nothing
-        Dim cvSeg As Boolean = False
         ' Takes the first IPv4 address the host reports and skips IPv6 entries.
         For Each ip As System.Net.IPAddress In adrList
             If ip.AddressFamily = Sockets.AddressFamily.InterNetwork Then
@@ -78,7 +76,7 @@ Public Class FormStatus
         Next
 
         'セグメントチェックメソッドの実行
-        cvSeg = SegmentCheck()
+        SegmentCheck()
 
         '------IPアドレスをスプリットしているよう？-------------------------------------
         ipcv = Split(ipadd.ToString(), ".", -1)
@@ -164,7 +162,7 @@ Public Class FormStatus
         dgvRef.Columns.Add("IP_ADR", "IPアドレス")
         dgvRef.Columns.Add("STATUS", "通信")
         'フォント設定
-        dgvRef.Font = New Font("", CSng(10))
+        dgvRef.Font = New Font("", 10)
         'データグリッドビューのオプション設定
         For k = 0 To dgvRef.ColumnCount - 1
             dgvRef.Columns(k).DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
@@ -223,9 +221,7 @@ Public Class FormStatus
 
     '通信状態の一覧表に機器情報を格納するプロシージャ
     Private Sub SET_DGV()
-        Dim mystNO As Integer = 0
         Dim Row As DataGridViewRow
-        Dim cell As DataGridViewColumn
         dgvPINGSTATUS.Rows.Clear()
         ' Walks the 20 by 20 map arrays; a division of 0 marks an empty slot.
         For i = 0 To 19
@@ -237,7 +233,6 @@ Public Class FormStatus
                 End If
                 Row = New DataGridViewRow
                 Row.CreateCells(dgvPINGSTATUS)
-                mystNO = mystNO + 1
                 Row.Cells(0).Value = ND_NO_ST(i, j)
                 Row.Cells(1).Value = ND_CD_ST(i, j)
                 Select Case DIV_ST(i, j)
@@ -266,10 +261,8 @@ Public Class FormStatus
                 dgvPINGSTATUS.Rows.Add(Row)
             Next
         Next
-        cell = dgvPINGSTATUS.Columns(0)
-
         ' NO holds integers, so rows sort numerically by node number.
-        dgvPINGSTATUS.Sort(cell, System.ComponentModel.ListSortDirection.Ascending)
+        dgvPINGSTATUS.Sort(dgvPINGSTATUS.Columns(0), System.ComponentModel.ListSortDirection.Ascending)
     End Sub
 #End Region
     '-------------------------------------------------------
@@ -589,7 +582,6 @@ SKIPWIFI:
             Exit Sub
         End If
         '対象がいない場合は処理を実行しない
-        Dim tg As String = ""
         Dim onodecount As Integer = 0
         For i = 0 To dgvPINGSTATUS.Rows.Count - 1
             If dgvPINGSTATUS.Rows(i).Cells("IP_ADR").Value = "自動取得" OrElse dgvPINGSTATUS.Rows(i).Cells("IP_ADR").Value = "不明" Then
