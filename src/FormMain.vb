@@ -366,7 +366,8 @@ Public Class FormMain
                 mCount = mCount + 1
             Else
                 If mCount = 0 Then
-                    If div(sender.tag.Split(",")(0), sender.tag.Split(",")(1)) > 0 Then
+                    strs = sender.tag.Split(",")
+                    If div(strs(0), strs(1)) > 0 Then
                         mCount = mCount + 1
                     End If
                 End If
