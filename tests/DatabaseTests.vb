@@ -1,5 +1,3 @@
-Imports Mono.Data.Sqlite
-
 Public Class DatabaseTests
     ''' <summary>Opens 編集→プロパティ on a cell and fills the dialog as a user does, then presses OK.</summary>
     Private Shared Sub SetProperties(ByVal ui As Ui, ByVal row As Integer, ByVal col As Integer, ByVal code As String, Optional ByVal ip As String = "", Optional ByVal layer As Integer = 0, Optional ByVal parent As String = Nothing, Optional ByVal inUse As Integer = 1, Optional ByVal present As Integer = 1, Optional ByVal listed As List(Of String) = Nothing)
@@ -25,13 +23,6 @@ Public Class DatabaseTests
                       prop.Close()
                   End Sub)
         ui.Main.PropMenuItem.PerformClick()
-    End Sub
-
-    Private Shared Sub Exec(ByVal ui As Ui, ByVal sql As String)
-        Using con As New SqliteConnection("Data Source=" & ui.DbPath)
-            con.Open()
-            Call New SqliteCommand(sql, con).ExecuteNonQuery()
-        End Using
     End Sub
 
     ''' <summary>A place with network 003: a router with a fixed address, a PC under it and a decoration icon.</summary>
@@ -128,7 +119,7 @@ Public Class DatabaseTests
     <Fact>
     Public Sub PropertiesRefuseACodePlacedElsewhereOrOfAnotherDivision()
         Using ui As New Ui()
-            Exec(ui, "INSERT INTO NODE_MST VALUES (1, 'PC09', 'PC09'), (1, 'PC05', 'PC05'), (2, 'SV01', 'SV01');" &
+            ui.Exec("INSERT INTO NODE_MST VALUES (1, 'PC09', 'PC09'), (1, 'PC05', 'PC05'), (2, 'SV01', 'SV01');" &
                      "INSERT INTO NODE_LAYOUT VALUES ('PC09', '支店', '1', 1, '1', 0, '', 0);")
             ui.Main.cmbJIGYOSHO.Text = "本社"
             ui.Drop(21, 0, 0)
@@ -147,7 +138,7 @@ Public Class DatabaseTests
         Using ui As New Ui()
             LayOut(ui)
             ui.Main.NW_SAVE.PerformClick()
-            Exec(ui, "DROP TABLE NODE_PROP")
+            ui.Exec("DROP TABLE NODE_PROP")
             ui.Main.tbNW_NAME.Text = "新LAN"
             ui.Answer(DialogResult.Yes)
             ui.Main.NW_SAVE.PerformClick()

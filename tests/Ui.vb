@@ -20,10 +20,7 @@ Friend Class Ui
 
     Public Sub New(Optional ByVal withDatabase As Boolean = True)
         If withDatabase Then
-            Using con As New SqliteConnection("Data Source=" & DbPath)
-                con.Open()
-                Call New SqliteCommand(File.ReadAllText(Path.Combine(Folder, "schema.sql")), con).ExecuteNonQuery()
-            End Using
+            Exec(File.ReadAllText(Path.Combine(Folder, "schema.sql")))
         End If
         File.WriteAllText(Path.Combine(Folder, "config.ini"), "[DB_INFO]" & vbCrLf & "DBPATH=" & If(withDatabase, DbPath, "") & vbCrLf & "USERID=" & vbCrLf & "PASS=" & vbCrLf)
         ticker.Start()
@@ -100,6 +97,13 @@ Friend Class Ui
     Public Sub SelectCell(ByVal row As Integer, ByVal col As Integer)
         Settle()
         Click(row, col)
+    End Sub
+
+    Public Sub Exec(ByVal sql As String)
+        Using con As New SqliteConnection("Data Source=" & DbPath)
+            con.Open()
+            Call New SqliteCommand(sql, con).ExecuteNonQuery()
+        End Using
     End Sub
 
     Public Function Rows(ByVal sql As String) As DataTable
